@@ -212,10 +212,9 @@ Public Class FrmMain
 
                             setCaption("Downloading Update ...")
                             setCaptionDetails("Downloading Version: " & Me.CurrentVersionFound)
+                            Me.cmdCancel.Visible = True
                             Application.DoEvents()
 
-
-                            Me.cmdCancel.Visible = True
 
                         Catch ex As Exception
                             MyLogFile.Log(New EException(ex))

@@ -1,0 +1,13 @@
+Namespace Global.Updater.Modules
+    Public Class LogFile
+        Private ReadOnly FilePath As String
+
+        Public Sub New(filePath As String)
+            Me.FilePath = filePath
+        End Sub
+
+        Public Sub Log(ex As Exception)
+            IO.File.AppendAllText(FilePath, String.Format("{0:yyyy-MM-dd HH:mm:ss} {1}{2}", Now, ex, Environment.NewLine))
+        End Sub
+    End Class
+End Namespace
