@@ -2,47 +2,46 @@ Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Runs the built updater under mono as a user runs it, in a run folder laid out as an installation:
-' the application's SampleApp.exe, the updater in Updater/ and C:/Windows/Temp for the download.
+' Runs the built updater under mono as a user runs it, in a run folder laid out as an installation: the application's
+' SampleApp.exe, the updater in Updater/ and its copy in tmp/UpdaterForms, and C:/Windows/Temp for the download.
 Public Class JobTests
     Implements IDisposable
 
     Private ReadOnly Run As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly Setup As Byte() = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleApp.exe"))
-    Private ReadOnly CopyArguments As String = "-self-silentmode--caller=" & Path.Combine(Run, "Updater") & "/../SampleApp.exe"
+    Private ReadOnly Updater As String = Path.Combine(Run, "Updater")
+    Private ReadOnly Copy As String = Path.Combine(Run, "tmp", "UpdaterForms")
+    Private ReadOnly Download As String = Path.Combine(Run, "C:/Windows/Temp/NewDownload.exe")
+    Private ReadOnly CopyArguments As String = "-self-silentmode--caller=" & Updater & "/../SampleApp.exe"
 
     Public Sub New()
-        Directory.CreateDirectory(Path.Combine(Run, "C:/Windows/Temp"))
-        Directory.CreateDirectory(Path.Combine(Run, "Updater"))
-        Directory.CreateDirectory(Path.Combine(Run, "tmp"))
-        For Each file As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-            IO.File.Copy(file, Path.Combine(Run, "Updater", Path.GetFileName(file)))
+        Directory.CreateDirectory(Path.GetDirectoryName(Download))
+        For Each folder As String In {Updater, Copy}
+            Directory.CreateDirectory(folder)
+            For Each file As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+                IO.File.Copy(file, Path.Combine(folder, Path.GetFileName(file)))
+            Next
         Next
         File.WriteAllBytes(Path.Combine(Run, "SampleApp.exe"), Setup)
     End Sub
 
-    Private ReadOnly Property Download As String
-        Get
-            Return Path.Combine(Run, "C:/Windows/Temp/NewDownload.exe")
-        End Get
-    End Property
 
-    ' Runs the updater with arguments against a server whose update information offers version, until the
+    ' Runs the updater in folder with arguments against a server whose update information offers version, until the
     ' sample application has written expectedRun to its run file (Nothing: until the updater ends); returns that file.
-    Private Function RunUpdater(arguments As String, version As String, setupFile As String, expectedRun As String) As String
+    Private Function RunUpdater(folder As String, arguments As String, version As String, setupFile As String, expectedRun As String) As String
         Dim runs As String = Path.Combine(Run, "SampleApp.runs.txt")
         Using server As New UpdateServer(New Dictionary(Of String, Byte()) From {{"setup.exe", Setup}})
             If version IsNot Nothing Then server.Files("update.txt") = Text.Encoding.ASCII.GetBytes(version & vbLf & server.Url & setupFile)
-            Dim config As String = Path.Combine(Run, "Updater", "Updater.ini")
+            Dim config As String = Path.Combine(folder, "Updater.ini")
             File.WriteAllText(config, Regex.Replace(File.ReadAllText(config), "UpdateSoftwareURL=.*", "UpdateSoftwareURL=" & server.Url & "update.txt"))
 
-            Dim start As New ProcessStartInfo("mono", String.Format("""{0}"" {1}", Path.Combine(Run, "Updater", "UpdaterForms.exe"), arguments)) With {.UseShellExecute = False, .WorkingDirectory = Run}
+            Dim start As New ProcessStartInfo("mono", String.Format("""{0}"" {1}", Path.Combine(folder, "UpdaterForms.exe"), arguments)) With {.UseShellExecute = False, .WorkingDirectory = Run}
             start.EnvironmentVariables("MONO_IOMAP") = "all"
-            start.EnvironmentVariables("MONO_PATH") = Path.Combine(Run, "Updater")
+            start.EnvironmentVariables("MONO_PATH") = folder
             start.EnvironmentVariables("TMPDIR") = Path.Combine(Run, "tmp")
             start.EnvironmentVariables("HOME") = Run
-            Using updater As Process = Process.Start(start)
-                Assert.True(updater.WaitForExit(60000))
+            Using started As Process = Process.Start(start)
+                Assert.True(started.WaitForExit(60000))
             End Using
 
             For second As Integer = 1 To 30
@@ -56,17 +55,18 @@ Public Class JobTests
 
     <Fact>
     Public Sub FirstStageSavesTheSettingsCopiesItselfAndStartsTheCopy()
-        Assert.Contains("/SampleApp.exe", RunUpdater("-silentmode", Nothing, "setup.exe", "/SampleApp.exe"))
+        Directory.Delete(Copy, True)
+        Assert.Contains("/SampleApp.exe", RunUpdater(Updater, "-silentmode", Nothing, "setup.exe", "/SampleApp.exe"))
 
-        Assert.True(File.Exists(Path.Combine(Run, "tmp", "UpdaterForms", "UpdaterForms.exe")))
+        Assert.True(File.Exists(Path.Combine(Copy, "UpdaterForms.exe")))
         Dim settings As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Run, ".mono"), "values.xml", SearchOption.AllDirectories).Single())
         Assert.Contains("3f2b8c1e-6d4a-4e59-9a07-5c1d2e8f7b40", settings)
-        Assert.Contains(Path.Combine(Run, "Updater", "Updater.ico"), settings)
+        Assert.Contains(Path.Combine(Updater, "Updater.ico"), settings)
     End Sub
 
     <Fact>
     Public Sub UpdateFoundIsDownloadedMarkedAndStarted()
-        Dim runs As String = RunUpdater(CopyArguments, "2.0.0.0", "setup.exe", "NewDownload.exe")
+        Dim runs As String = RunUpdater(Copy, CopyArguments, "2.0.0.0", "setup.exe", "NewDownload.exe")
 
         Assert.Contains("NewDownload.exe", runs)
         Assert.DoesNotContain("SampleApp.exe", runs)
@@ -76,13 +76,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub NoUpdateRelaunchesTheApplication()
-        Assert.Contains("/SampleApp.exe", RunUpdater(CopyArguments, "1.0.0.0", "setup.exe", "/SampleApp.exe"))
+        Assert.Contains("/SampleApp.exe", RunUpdater(Copy, CopyArguments, "1.0.0.0", "setup.exe", "/SampleApp.exe"))
         Assert.False(File.Exists(Download))
     End Sub
 
     <Fact>
     Public Sub FailedDownloadSavesNothingAndRelaunchesTheApplication()
-        Assert.Contains("/SampleApp.exe", RunUpdater(CopyArguments, "2.0.0.0", "missing.exe", "/SampleApp.exe"))
+        Assert.Contains("/SampleApp.exe", RunUpdater(Copy, CopyArguments, "2.0.0.0", "missing.exe", "/SampleApp.exe"))
         Assert.False(File.Exists(Download))
     End Sub
 
@@ -93,7 +93,7 @@ Public Class JobTests
         File.Copy(Process.GetCurrentProcess().MainModule.FileName, runtime)
         Using application As Process = Process.Start(runtime, """" & Path.Combine(Run, "SampleApp.exe") & """ 60")
             Threading.Thread.Sleep(1000)
-            Dim runs As String = RunUpdater(CopyArguments, "2.0.0.0", "setup.exe", Nothing)
+            Dim runs As String = RunUpdater(Copy, CopyArguments, "2.0.0.0", "setup.exe", Nothing)
             application.Kill()
 
             Assert.Single(runs.Trim().Split({vbLf}, StringSplitOptions.None))
