@@ -1,13 +1,13 @@
 Namespace Global.Updater.Modules
     Public Class LogFile
-        Private ReadOnly FilePath As String
+        Private ReadOnly _FilePath As String
 
         Public Sub New(filePath As String)
-            Me.FilePath = filePath
+            _FilePath = filePath
         End Sub
 
         Public Sub Log(ex As Exception)
-            IO.File.AppendAllText(FilePath, String.Format("{0:yyyy-MM-dd HH:mm:ss} {1}{2}", Now, ex, Environment.NewLine))
+            IO.File.AppendAllText(_FilePath, String.Format("{0:yyyy-MM-dd HH:mm:ss} {1}{2}", Now, ex, Environment.NewLine))
         End Sub
     End Class
 End Namespace

@@ -9,14 +9,14 @@ Public Class JobTests
 
     Private ReadOnly Run As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly Setup As Byte() = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleApp.exe"))
-    Private ReadOnly Updater As String = Path.Combine(Run, "Updater")
-    Private ReadOnly Copy As String = Path.Combine(Run, "tmp", "UpdaterForms")
+    Private ReadOnly UpdaterFolder As String = Path.Combine(Run, "Updater")
+    Private ReadOnly CopyFolder As String = Path.Combine(Run, "tmp", "UpdaterForms")
     Private ReadOnly Download As String = Path.Combine(Run, "C:/Windows/Temp/NewDownload.exe")
-    Private ReadOnly CopyArguments As String = "-self-silentmode--caller=" & Updater & "/../SampleApp.exe"
+    Private ReadOnly CopyArguments As String = "-self-silentmode--caller=" & UpdaterFolder & "/../SampleApp.exe"
 
     Public Sub New()
         Directory.CreateDirectory(Path.GetDirectoryName(Download))
-        For Each folder As String In {Updater, Copy}
+        For Each folder As String In {UpdaterFolder, CopyFolder}
             Directory.CreateDirectory(folder)
             For Each file As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
                 IO.File.Copy(file, Path.Combine(folder, Path.GetFileName(file)))
@@ -55,18 +55,18 @@ Public Class JobTests
 
     <Fact>
     Public Sub FirstStageSavesTheSettingsCopiesItselfAndStartsTheCopy()
-        Directory.Delete(Copy, True)
-        Assert.Contains("/SampleApp.exe", RunUpdater(Updater, "-silentmode", Nothing, "setup.exe", "/SampleApp.exe"))
+        Directory.Delete(CopyFolder, True)
+        Assert.Contains("/SampleApp.exe", RunUpdater(UpdaterFolder, "-silentmode", Nothing, "setup.exe", "/SampleApp.exe"))
 
-        Assert.True(File.Exists(Path.Combine(Copy, "UpdaterForms.exe")))
+        Assert.True(File.Exists(Path.Combine(CopyFolder, "UpdaterForms.exe")))
         Dim settings As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Run, ".mono"), "values.xml", SearchOption.AllDirectories).Single())
         Assert.Contains("3f2b8c1e-6d4a-4e59-9a07-5c1d2e8f7b40", settings)
-        Assert.Contains(Path.Combine(Updater, "Updater.ico"), settings)
+        Assert.Contains(Path.Combine(UpdaterFolder, "Updater.ico"), settings)
     End Sub
 
     <Fact>
     Public Sub UpdateFoundIsDownloadedMarkedAndStarted()
-        Dim runs As String = RunUpdater(Copy, CopyArguments, "2.0.0.0", "setup.exe", "NewDownload.exe")
+        Dim runs As String = RunUpdater(CopyFolder, CopyArguments, "2.0.0.0", "setup.exe", "NewDownload.exe")
 
         Assert.Contains("NewDownload.exe", runs)
         Assert.DoesNotContain("SampleApp.exe", runs)
@@ -76,13 +76,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub NoUpdateRelaunchesTheApplication()
-        Assert.Contains("/SampleApp.exe", RunUpdater(Copy, CopyArguments, "1.0.0.0", "setup.exe", "/SampleApp.exe"))
+        Assert.Contains("/SampleApp.exe", RunUpdater(CopyFolder, CopyArguments, "1.0.0.0", "setup.exe", "/SampleApp.exe"))
         Assert.False(File.Exists(Download))
     End Sub
 
     <Fact>
     Public Sub FailedDownloadSavesNothingAndRelaunchesTheApplication()
-        Assert.Contains("/SampleApp.exe", RunUpdater(Copy, CopyArguments, "2.0.0.0", "missing.exe", "/SampleApp.exe"))
+        Assert.Contains("/SampleApp.exe", RunUpdater(CopyFolder, CopyArguments, "2.0.0.0", "missing.exe", "/SampleApp.exe"))
         Assert.False(File.Exists(Download))
     End Sub
 
@@ -93,7 +93,7 @@ Public Class JobTests
         File.Copy(Process.GetCurrentProcess().MainModule.FileName, runtime)
         Using application As Process = Process.Start(runtime, """" & Path.Combine(Run, "SampleApp.exe") & """ 60")
             Threading.Thread.Sleep(1000)
-            Dim runs As String = RunUpdater(Copy, CopyArguments, "2.0.0.0", "setup.exe", Nothing)
+            Dim runs As String = RunUpdater(CopyFolder, CopyArguments, "2.0.0.0", "setup.exe", Nothing)
             application.Kill()
 
             Assert.Single(runs.Trim().Split({vbLf}, StringSplitOptions.None))
