@@ -15,7 +15,7 @@ cp stubs/SampleApp/bin/Debug/net48/SampleApp.exe "$RUN/"
 cp "$RUN/SampleApp.exe" "$RUN/server/"
 printf '%s\nhttp://127.0.0.1:8765/%s\n' "${UPDATE_VERSION:-2.0.0.0}" "${SETUP_FILE:-SampleApp.exe}" > "$RUN/server/update.txt"
 python3 -m http.server --bind 127.0.0.1 8765 --directory "$RUN/server" >/dev/null 2>&1 & PIDS=$!
-if [ -z "$DISPLAY" ]; then Xvfb :99 >/dev/null 2>&1 & PIDS="$PIDS $!"; export DISPLAY=:99; fi
+if [ -z "$DISPLAY" ]; then Xvfb :99 -noreset >/dev/null 2>&1 & PIDS="$PIDS $!"; export DISPLAY=:99; fi
 trap 'kill $PIDS' EXIT
 # Mono names a process after its runtime's file, so the application runs in a copy of it named SampleApp.
 if [ -n "$APP_SECONDS" ]; then cp "$(readlink -f "$(command -v mono)")" "$RUN/SampleApp"; "$RUN/SampleApp" "$RUN/SampleApp.exe" "$APP_SECONDS" & fi
