@@ -251,9 +251,14 @@ Public Class FrmMain
                 Try
                     .Write(e.Result, 0, e.Result.Length)
                     .Flush()
-                    .Close()
                 Catch ex As Exception
+                    MyLogFile.Log(New EException(ex))
+                    DownloadFailed()
+                    UpdateFailed(, "Download Failed")
 
+                    Return
+                Finally
+                    .Close()
                 End Try
             End With
 
