@@ -137,7 +137,7 @@ Public Class FrmMain
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Show()
 
         If Not SelfCalling Then
@@ -184,7 +184,7 @@ Public Class FrmMain
         End If
     End Sub
 
-    Private Sub tmrStartUpdater_Tick(sender As Object, e As EventArgs) Handles tmrStartUpdate.Tick
+    Private Sub tmrStartUpdate_Tick(sender As Object, e As EventArgs) Handles tmrStartUpdate.Tick
         Me.tmrStartUpdate.Enabled = False
 
         If SelfCalling Then
