@@ -6,7 +6,7 @@ Imports Updater.Exceptions
 Public Class FrmMain
     Private Const COMM_KEY As String = "75771f5f7463481597c6e667dedb787766c04f8daee745f49a017d3678a9d70d"
 
-    Private Property CROSS___RunningUpdate As Boolean
+    Private Property CROSS_RunningUpdate As Boolean
         Get
             Return CBool(GetSetting(COMM_KEY, COMM_KEY, "RunningUpdate", "0"))
         End Get
@@ -147,7 +147,7 @@ Public Class FrmMain
 
             Dim tmpIconFullPath As String = ApplicationPath & IconRelativeFilePath
             If Not IconRelativeFilePath = String.Empty And IO.File.Exists(tmpIconFullPath) Then CROSS_SetupIconFullPath = tmpIconFullPath
-            CROSS___RunningUpdate = True
+            CROSS_RunningUpdate = True
 
             If FileIO.FileSystem.DirectoryExists(UPDATER_EXPECTED_START_UP_PATH) Then
                 Try
@@ -305,7 +305,7 @@ Public Class FrmMain
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
         If Not isInstallationSuccessful Then
-            CROSS___RunningUpdate = False
+            CROSS_RunningUpdate = False
             Try
                 Dim runningProcess = Process.GetProcessesByName(EIO.getFileNameWithoutExtension(getAppExecutorRelativePath))
                 If runningProcess.Length = 0 Then
