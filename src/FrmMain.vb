@@ -158,12 +158,12 @@ Public Class FrmMain
 
             FileIO.FileSystem.CopyDirectory(FileIO.FileSystem.GetParentPath(Application.ExecutablePath), UPDATER_EXPECTED_START_UP_PATH, True)
 
-            Dim xSha As String = "-self"
-            If SilentMode Then xSha = xSha & "-silentmode"
-            xSha = xSha & String.Format("--caller={0}{1}", FileIO.FileSystem.GetParentPath(Application.ExecutablePath), getAppExecutorRelativePath)
+            Dim arguments As String = "-self"
+            If SilentMode Then arguments = arguments & "-silentmode"
+            arguments = arguments & String.Format("--caller={0}{1}", FileIO.FileSystem.GetParentPath(Application.ExecutablePath), getAppExecutorRelativePath)
 
             System.Threading.Thread.Sleep(1000)
-            Process.Start(String.Format("{0}\{1}", UPDATER_EXPECTED_START_UP_PATH, EIO.getFileName(Application.ExecutablePath)), xSha)
+            Process.Start(String.Format("{0}\{1}", UPDATER_EXPECTED_START_UP_PATH, EIO.getFileName(Application.ExecutablePath)), arguments)
 
             System.Threading.Thread.Sleep(1000)
             With Me.tmrStartUpdate
