@@ -109,10 +109,11 @@ Public Class FrmMain
     Private isInstallationSuccessful As Boolean
 
     Private Sub DownloadFailed()
-        Dim tmpString = Me.LinkLblURL
-        tmpString.Text = Me.CurrentVersionURL
-        tmpString.LinkArea = New LinkArea(0, tmpString.Text.Length)
-        tmpString.Visible = True
+        With Me.LinkLblURL
+            .Text = Me.CurrentVersionURL
+            .LinkArea = New LinkArea(0, .Text.Length)
+            .Visible = True
+        End With
     End Sub
 
     Private Sub setCaption(sCaption As String)
